@@ -1,0 +1,326 @@
+Namespace Belmetro
+''' <summary>
+''' Date and time display at one slave address. Each field maps to one device variable code and is
+''' read and written as two hex digits.
+''' </summary>
+Public Class Calendar
+    Inherits Slave
+
+    ' Private members
+    Private _worker As System.ComponentModel.BackgroundWorker
+
+    ' Events
+    Public Event ReadConfigDone(ByVal Result As AsyncResult)
+    Public Event WriteConfigDone(ByVal Result As AsyncResult)
+
+    ' Properties
+    Private _Seconds As Integer
+    Private _Minutes As Integer
+    Private _Hours As Integer
+    Private _Day As Integer
+    Private _Month As Integer
+    Private _Year As Integer
+
+    Private _Type As Integer
+
+    Public Property Seconds() As Integer
+        Get
+            Return _Seconds
+        End Get
+        Set(ByVal Value As Integer)
+            _Seconds = Value
+        End Set
+    End Property
+
+    Public Property Minutes() As Integer
+        Get
+            Return _Minutes
+        End Get
+        Set(ByVal Value As Integer)
+            _Minutes = Value
+        End Set
+    End Property
+
+    Public Property Hours() As Integer
+        Get
+            Return _Hours
+        End Get
+        Set(ByVal Value As Integer)
+            _Hours = Value
+        End Set
+    End Property
+
+    Public Property Day() As Integer
+        Get
+            Return _Day
+        End Get
+        Set(ByVal Value As Integer)
+            _Day = Value
+        End Set
+    End Property
+
+    Public Property Month() As Integer
+        Get
+            Return _Month
+        End Get
+        Set(ByVal Value As Integer)
+            _Month = Value
+        End Set
+    End Property
+
+    Public Property Year() As Integer
+        Get
+            Return _Year
+        End Get
+        Set(ByVal Value As Integer)
+            _Year = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Values above 7 are stored as 1; zero and negative values pass through unchanged.
+    ''' </summary>
+    Public Property Type() As Integer
+        Get
+            Return _Type
+        End Get
+        Set(ByVal Value As Integer)
+            If Value > 7 Then
+                Value = 1
+            End If
+            _Type = Value
+        End Set
+    End Property
+
+    ''' <summary>
+    ''' Only sets local fields. Nothing is sent to the device until ReadConfig or WriteConfig runs.
+    ''' </summary>
+    Public Sub New(ByVal Name As String, ByVal Address As Integer)
+
+        Me.Address = Address
+        Me.Name = Name
+
+    End Sub
+
+    ''' <summary>
+    ''' Runs ReadConfig on a worker thread. RunWorkerCompleted is raised on the context captured
+    ''' here, so when this is called from the UI thread, ReadConfigDone handlers can update
+    ''' controls. A second call replaces _worker while the first may still be running.
+    ''' </summary>
+    Public Overrides Sub BeginReadConfig()
+
+        _worker = New System.ComponentModel.BackgroundWorker
+        AddHandler _worker.DoWork, AddressOf ReadConfigWorker
+        AddHandler _worker.RunWorkerCompleted, AddressOf ReadConfigCompleted
+        _worker.RunWorkerAsync()
+
+    End Sub
+
+    Private Sub ReadConfigWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+
+        ReadConfig()
+
+    End Sub
+
+    Private Sub ReadConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+
+        Dim r As New AsyncResult
+        ' Reply errors inside ReadConfig do not throw, so IsError here reflects only exceptions.
+        r.IsError = Not e.Error Is Nothing
+        r.Err = e.Error
+        RaiseEvent ReadConfigDone(r)
+
+    End Sub
+
+    ''' <summary>
+    ''' Reads each field with a get command. A field whose command fails is set to 0 rather than
+    ''' keeping its previous value, and no error is raised.
+    ''' </summary>
+    Public Sub ReadConfig()
+        Dim r As ValtaLin.Belmetro.CommandResult
+        Dim evenday, evenhours, evenminutes, evenmonth, evenseconds, eventype, evenyear As Object
+
+
+        ReadName()
+
+        evenseconds = 0
+        evenminutes = 0
+        evenhours = 0
+        evenday = 0
+        evenmonth = 0
+        eventype = 0
+        evenyear = 0
+
+
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":S")
+        If Not r.IsError Then
+            evenseconds = r.Data
+
+        End If
+
+        ' Data holds two hex digits, and prefixing "&H" makes the string-to-Integer conversion
+        ' read them as hex, so "2C" becomes 44. The fallback 0 gives "&H0", which is 0.
+        Seconds = "&H" & (evenseconds)
+
+        evenhours = 0
+
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":H")
+        If Not r.IsError Then
+            evenhours = r.Data
+
+        End If
+
+        Hours = "&H" & (evenhours)
+
+        evenminutes = 0
+
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":M")
+        If Not r.IsError Then
+            evenminutes = r.Data
+
+        End If
+
+        Minutes = "&H" & (evenminutes)
+
+        evenday = 0
+
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":3")
+        If Not r.IsError Then
+            evenday = r.Data
+
+        End If
+
+        Day = "&H" & (evenday)
+
+        evenmonth = 0
+
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":4")
+        If Not r.IsError Then
+            evenmonth = r.Data
+
+        End If
+
+        Month = "&H" & (evenmonth)
+
+        evenyear = 0
+
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":5")
+        If Not r.IsError Then
+            evenyear = r.Data
+
+        End If
+
+        Year = "&H" & (evenyear)
+
+        eventype = 0
+
+        ' The variable code here is a lowercase L, not the digit 1.
+        r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":l")
+        If Not r.IsError Then
+            eventype = r.Data
+
+        End If
+
+        Type = "&H" & (eventype)
+
+
+    End Sub
+
+    Public Overrides Sub BeginWriteConfig()
+
+        _worker = New System.ComponentModel.BackgroundWorker
+        AddHandler _worker.DoWork, AddressOf WriteConfigWorker
+        AddHandler _worker.RunWorkerCompleted, AddressOf WriteConfigCompleted
+        _worker.RunWorkerAsync()
+
+    End Sub
+
+    Private Sub WriteConfigWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+
+        WriteConfig()
+
+    End Sub
+
+    Private Sub WriteConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+
+        Dim r As New AsyncResult
+        r.IsError = Not e.Error Is Nothing
+        r.Err = e.Error
+        RaiseEvent WriteConfigDone(r)
+
+    End Sub
+
+    ''' <summary>
+    ''' Writes the fields in a fixed order and stops at the first failed reply. Fields already sent
+    ''' stay changed on the device, and WriteName runs only if every write succeeds.
+    ''' </summary>
+    Public Overridable Sub WriteConfig()
+
+        Dim doStoplightCommand As Boolean = False
+        Dim r As ValtaLin.Belmetro.CommandResult
+        Dim commandValue As String
+
+        ' X2 gives at least two uppercase hex digits: 44 becomes "2C" and 5 becomes "05". A value
+        ' above 255 gives three digits.
+        commandValue = Seconds.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":S:" & commandValue)
+        ' Attachment state is recorded before the error check, so a failed write still updates it.
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting seconds." & vbCrLf & r.Message)
+        End If
+        commandValue = Hours.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":H:" & commandValue)
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting hours." & vbCrLf & r.Message)
+        End If
+
+        commandValue = Minutes.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":M:" & commandValue)
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting minutes." & vbCrLf & r.Message)
+        End If
+
+        commandValue = Day.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":3:" & commandValue)
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting day." & vbCrLf & r.Message)
+        End If
+
+        commandValue = Month.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":4:" & commandValue)
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting month." & vbCrLf & r.Message)
+        End If
+
+        commandValue = Year.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":5:" & commandValue)
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting year." & vbCrLf & r.Message)
+        End If
+
+        commandValue = Type.ToString("X2")
+
+        r = Controller.Connection.SendCommand("set:" & Me.Address.ToString("X2") & ":l:" & commandValue)
+        Me._IsAttached = r.IsConnected
+        If r.IsError Then
+            Throw New System.Exception("Error setting type." & vbCrLf & r.Message)
+        End If
+        WriteName()
+
+    End Sub
+
+
+End Class
+End Namespace
