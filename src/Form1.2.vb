@@ -4,8 +4,8 @@ Imports System.Runtime.Serialization.Formatters.Binary
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-    Public WithEvents myControllers As Belmetro.ControllerCollection(Of ValtaLin)
-    Public WithEvents SelController As ValtaLin
+    Public WithEvents myControllers As Belmetro.ControllerCollection(Of Belmetro.Controller)
+    Public WithEvents SelController As Belmetro.Controller
     Public WithEvents SelSlave As Belmetro.Slave
 
     Private FilePath As String = ""
@@ -66,7 +66,7 @@ Partial Public Class Form1
             Try
                 myControllers = formatter.Deserialize(fs)
             Catch ex As Exception
-                myControllers = New Belmetro.ControllerCollection(Of ValtaLin)
+                myControllers = New Belmetro.ControllerCollection(Of Belmetro.Controller)
             Finally
                 fs.Close()
             End Try
@@ -83,7 +83,7 @@ Partial Public Class Form1
         ConfigDigitDropdown(cmbDig4)
     End Sub
 
-    Private Sub QueryDevicesDone(ByVal Controllers As Belmetro.ControllerCollection(Of ValtaLin)) Handles myControllers.QueryDevicesDone
+    Private Sub QueryDevicesDone(ByVal Controllers As Belmetro.ControllerCollection(Of Belmetro.Controller)) Handles myControllers.QueryDevicesDone
         myControllers = Controllers
         PopulateTreeView()
         SelectSlavePanel("None")
@@ -98,7 +98,7 @@ Partial Public Class Form1
 
         tvControllers.Nodes.Clear()
 
-        For Each Controller As ValtaLin In myControllers
+        For Each Controller As Belmetro.Controller In myControllers
             If Controller.Connection.IsConnected Then
                 Node11 = tvControllers.Nodes.Add("contr-" & Controller.GUID.ToString, Controller.Name, 2)
                 Node11.SelectedImageIndex = 2
@@ -285,7 +285,7 @@ Partial Public Class Form1
                 Case "slave"
 
                     SetSelected()
-                    If Not SelSlave(True) Then
+                    If Not SelSlave.IsAttached(True) Then
                         MsgBox("Device is not connected.")
                         grpSlave.Visible = False
                         grpController.Visible = False

@@ -252,11 +252,11 @@ Partial Public Class Form1
 						' Month is 1 to 12, while the combo index is 0 to 11.
 						cmbCalMonth.SelectedIndex = .Month - 1
 						Select Case .Type
-							Case Belmetro.Calendar.CalType.ClockOnly
+							Case Belmetro.Calendar.DisplayType.ClockOnly
 								radCalClockOnly.Checked = True
-							Case Belmetro.Calendar.CalType.CalendarOnly
+							Case Belmetro.Calendar.DisplayType.CalendarOnly
 								radCalCalendarOnly.Checked = True
-							Case Belmetro.Calendar.CalType.ClockAndCalendar
+							Case Belmetro.Calendar.DisplayType.Alternate
 								radCalAlternate.Checked = True
 						End Select
 					End With

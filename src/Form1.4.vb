@@ -213,7 +213,7 @@ Partial Public Class Form1
             tvControllers.SelectedNode.Nodes.Clear()
         End If
     End Sub
-    Public Sub QueryControllerDevicesDone(ByVal Controller As ValtaLin) Handles SelController.QueryDevicesDone
+    Public Sub QueryControllerDevicesDone(ByVal Controller As Belmetro.Controller) Handles SelController.QueryDevicesDone
         ' The tree is rebuilt from the new device list before the loading panel is cleared.
         PopulateTreeView()
         SelectSlavePanel("None")
@@ -241,7 +241,7 @@ Partial Public Class Form1
 
     Private Sub SerialPortAttachedToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SerialPortAttachedToolStripMenuItem.Click
         Dim sc As New Belmetro.SerialConnection
-        Dim CT As New ValtaLin("New Controller", sc)
+        Dim CT As New Belmetro.Controller("New Controller", sc)
 
         myControllers.Add(CT)
         PopulateTreeView()

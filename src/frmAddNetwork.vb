@@ -1,7 +1,7 @@
 Imports ValtaLin.Belmetro
 
 Public Class frmAddNetwork
-    Public WithEvents myController As ValtaLin
+    Public WithEvents myController As Controller
     Private Sub frmAddNetwork_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The range must be set before a discovered port is copied in, since a Value outside
         ' Minimum..Maximum throws.
@@ -9,14 +9,14 @@ Public Class frmAddNetwork
         nubRemotePort.Minimum = 1
         nubLocalPort.Maximum = 65535
         nubRemotePort.Maximum = 65535
-        Dim Devices As New Belmetro.ControllerCollection(Of ValtaLin)()
+        Dim Devices As New Belmetro.ControllerCollection(Of Controller)()
         Devices = NetworkConnection.DiscoverNetworkDevices()
         lstDevices.DisplayMember = "DisplayName"
         lstDevices.Items.Clear()
         ' This plain string sits at index 0, so it fails the Controller test and leads to the
         ' manual path.
         lstDevices.Items.Add("Manual Entry")
-        For Each d As ValtaLin In Devices
+        For Each d As Controller In Devices
             lstDevices.Items.Add(d)
         Next
 
@@ -26,7 +26,7 @@ Public Class frmAddNetwork
 
         ' No selection (Nothing) also fails this test and clears the fields.
         If TypeOf lstDevices.SelectedItem Is Controller Then
-            With CType(lstDevices.SelectedItem, ValtaLin)
+            With CType(lstDevices.SelectedItem, Controller)
                 txtIPAddress.Text = DirectCast(.Connection, NetworkConnection).IPAddress
                 nubRemotePort.Value = DirectCast(.Connection, NetworkConnection).RemotePort
                 nubLocalPort.Value = DirectCast(.Connection, NetworkConnection).LocalPort

@@ -23,6 +23,15 @@ Public Class Calendar
 
     Private _Type As Integer
 
+    ''' <summary>
+    ''' What the display shows, the value of Type (variable code l).
+    ''' </summary>
+    Public Enum DisplayType
+        ClockOnly = 1
+        CalendarOnly = 2
+        Alternate = 3
+    End Enum
+
     Public Property Seconds() As Integer
         Get
             Return _Seconds

@@ -11,7 +11,7 @@ Namespace Belmetro
     ''' of the saved file by the NonSerialized fields below.
     ''' </summary>
     <Serializable()> Public Class ControllerCollection(Of Controller)
-        Inherits Collection(Of ValtaLin)
+        Inherits Collection(Of Belmetro.Controller)
 
         <NonSerialized()> Private _worker As BackgroundWorker
         <NonSerialized()> Public m_delDevicesDoneDelegate As QueryDevicesDoneDelegate
@@ -60,11 +60,11 @@ Namespace Belmetro
 
         ''' <summary>
         ''' This never returns Nothing. When no GUID text matches exactly, it returns a new empty
-        ''' ValtaLin.
+        ''' Controller.
         ''' </summary>
-        Public Function GetItem(ByVal GUID As String) As ValtaLin
-            Dim _Result As New ValtaLin
-            For Each Item As ValtaLin In Items
+        Public Function GetItem(ByVal GUID As String) As Belmetro.Controller
+            Dim _Result As New Belmetro.Controller
+            For Each Item As Belmetro.Controller In Items
                 If Item.GUID.ToString = GUID Then
                     _Result = Item
                     Exit For
@@ -97,7 +97,7 @@ Namespace Belmetro
         ''' Controllers that are not connected are skipped.
         ''' </summary>
         Public Sub QueryDevices()
-            For Each _Controller As ValtaLin In Items
+            For Each _Controller As Belmetro.Controller In Items
                 If _Controller.Connection.IsConnected Then _Controller.QueryDevices()
             Next
         End Sub
