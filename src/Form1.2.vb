@@ -324,7 +324,7 @@ Partial Public Class Form1
                     ContextMenuStrip1.Items.Add("&Remove Controller", Nothing, AddressOf RemoveController_Click)
                     ContextMenuStrip1.Items.Add("&Display Mode", Nothing, AddressOf DisplayMode_Click)
                     Select Case True
-                        Case TypeOf myControllers.GetItem(tvControllers.SelectedNode.Text).Connection Is Belmetro.NetworkConnection
+                        Case TypeOf SelController.Connection Is Belmetro.NetworkConnection
                             ContextMenuStrip1.Items.Add("&Get Setup Record", Nothing, AddressOf ReadSetupRecord_Click)
                     End Select
 

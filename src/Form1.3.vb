@@ -228,7 +228,7 @@ Partial Public Class Form1
 						cmbDig3.SelectedIndex = .Digit3
 						cmbDig4.SelectedIndex = .Digit4
 						' The decimal position is one bit per digit: 1, 2, 4 and 8 select digits 1
-						' to 4. Any other value falls back to digit 1.
+						' to 4. Any other value means no decimal point.
 						Select Case .DecimalLocation
 							Case 1
 								radDecDig1.Checked = True
@@ -239,7 +239,7 @@ Partial Public Class Form1
 							Case 8
 								radDecDig4.Checked = True
 							Case Else
-								radDecDig1.Checked = True
+								radNoDecimal.Checked = True
 						End Select
 					End With
 					SelectSlavePanel("PriceDisplay")
@@ -355,23 +355,23 @@ Partial Public Class Form1
 					End If
 					.StartHour = CInt(nudStart.Value)
 					.StopHour = CInt(nudStop.Value)
+					.ThousandsSeperator = chkThousandsSeperator.Checked
+					Dim sOption As String = cmbIncrementType.SelectedItem.ToString
+					If sOption = "Off" Then
+						.IncrementType = Belmetro.IncrementType.Off
+					ElseIf sOption = "Seconds" Then
+						.IncrementType = Belmetro.IncrementType.Seconds
+					ElseIf sOption = "Minutes" Then
+						.IncrementType = Belmetro.IncrementType.Minutes
+					ElseIf sOption = "Hours" Then
+						.IncrementType = Belmetro.IncrementType.Hours
+					ElseIf sOption = "Days" Then
+						.IncrementType = Belmetro.IncrementType.Days
+					End If
 					' The PC clock replaces the hour, minute and current day typed on the form.
 					If chkSetTime.Checked Then
 						.Hours = DateTime.Now.Hour
 						.Minutes = DateTime.Now.Minute
-						.ThousandsSeperator = chkThousandsSeperator.Checked
-						Dim sOption As String = cmbIncrementType.SelectedItem.ToString
-						If sOption = "Off" Then
-							.IncrementType = Belmetro.IncrementType.Off
-						ElseIf sOption = "Seconds" Then
-							.IncrementType = Belmetro.IncrementType.Seconds
-						ElseIf sOption = "Minutes" Then
-							.IncrementType = Belmetro.IncrementType.Minutes
-						ElseIf sOption = "Hours" Then
-							.IncrementType = Belmetro.IncrementType.Hours
-						ElseIf sOption = "Days" Then
-							.IncrementType = Belmetro.IncrementType.Days
-						End If
 						' .NET numbers Sunday as 0, while the device wants Monday 1 through Sunday
 						' 7. A plain cast would therefore be wrong.
 						Select Case DateTime.Now.DayOfWeek
