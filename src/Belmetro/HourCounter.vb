@@ -1,15 +1,11 @@
 Namespace Belmetro
     ''' <summary>
     ''' A Scoreboard whose count runs past four digits. Registers 1 to 5 hold the count, lowest byte
-    ''' first, registers 6 and 7 the increment, and S and E the start and stop hours.
+    ''' first, registers 6 and 7 the increment, and S and E the start and stop hours. Its workers
+    ''' and their ReadConfigDone and WriteConfigDone events are the Scoreboard's.
     ''' </summary>
     Public Class HourCounter
         Inherits Scoreboard
-
-        Private _worker As System.ComponentModel.BackgroundWorker
-
-        Public Event ReadConfigDone(ByVal Result As AsyncResult)
-        Public Event WriteConfigDone(ByVal Result As AsyncResult)
 
         Public Property Increment() As Integer
         Public Property StartHour() As Integer
@@ -17,24 +13,6 @@ Namespace Belmetro
 
         Public Sub New(ByVal Name As String, ByVal Address As Integer)
             MyBase.New(Name, Address)
-        End Sub
-
-        Public Overrides Sub BeginReadConfig()
-            _worker = New System.ComponentModel.BackgroundWorker
-            AddHandler _worker.DoWork, AddressOf ReadConfigWorker
-            AddHandler _worker.RunWorkerCompleted, AddressOf ReadConfigCompleted
-            _worker.RunWorkerAsync()
-        End Sub
-
-        Private Sub ReadConfigWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-            ReadConfig()
-        End Sub
-
-        Private Sub ReadConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-            Dim Result As New AsyncResult
-            Result.IsError = (Not e.Error Is Nothing)
-            Result.Err = e.Error
-            RaiseEvent ReadConfigDone(Result)
         End Sub
 
         Public Overrides Sub ReadConfig()
@@ -60,24 +38,6 @@ Namespace Belmetro
             WriteRegister("7", (Increment >> 8) And &HFF, "increment")
             WriteRegister("S", StartHour, "start hour")
             WriteRegister("E", StopHour, "stop hour")
-        End Sub
-
-        Public Overrides Sub BeginWriteConfig()
-            _worker = New System.ComponentModel.BackgroundWorker
-            AddHandler _worker.DoWork, AddressOf WriteConfigWorker
-            AddHandler _worker.RunWorkerCompleted, AddressOf WriteConfigCompleted
-            _worker.RunWorkerAsync()
-        End Sub
-
-        Private Sub WriteConfigWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
-            WriteConfig()
-        End Sub
-
-        Private Sub WriteConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
-            Dim Result As New AsyncResult
-            Result.IsError = (Not e.Error Is Nothing)
-            Result.Err = e.Error
-            RaiseEvent WriteConfigDone(Result)
         End Sub
 
         Private Function ReadRegister(ByVal Code As String, ByVal Setting As String) As Integer

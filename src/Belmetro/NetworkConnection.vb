@@ -9,7 +9,6 @@ Namespace Belmetro
 ''' Controllers answer R and their record.
 ''' </summary>
 <Serializable()> _
-<System.Xml.Serialization.XmlInclude(GetType(NetworkConnection))> _
 Public Class NetworkConnection
     Inherits Connection
 
