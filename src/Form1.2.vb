@@ -17,6 +17,7 @@ Partial Public Class Form1
 
         ' Add any initialization after the InitializeComponent() call.
         Me.Size = My.Settings.MainFormSize
+        Me.StartPosition = FormStartPosition.Manual
         Me.Location = My.Settings.MainFormLocation
         Me.Text = Application.ProductName & " " & Application.ProductVersion
 

@@ -41,13 +41,16 @@ Public Class FormTests
     End Sub
 
     <Fact>
-    Public Sub ClosingAndStartingAgainBringsTheControllerBack()
+    Public Sub ClosingAndStartingAgainBringsTheControllerAndWindowPlaceBack()
         Using b As New Bus("04:04:Price")
             Run(Sub()
-                    OpenForm(b).Close()
+                    Dim Closed As Form1 = OpenForm(b)
+                    Closed.Location = New Point(130, 90)
+                    Closed.Close()
                     Dim f As Form1 = Forms.Form1
                     f.Show()
                     WaitFor(Function() f.tvControllers.Enabled)
+                    Assert.Equal(New Point(130, 90), f.Location)
                     Assert.Equal("Controller", f.tvControllers.Nodes(0).Text)
                     Assert.Equal("Price (004)", f.tvControllers.Nodes(0).Nodes(0).Text)
                 End Sub)
@@ -165,20 +168,20 @@ Public Class PanelTests
     <Fact>
     Public Sub TwelveDigitCounterSavesIncrementTypeAndSeparatorWithAutomaticTimeOff()
         Using b As New Bus("06:06:Twelve")
-            b.Hold(6, "1=FF 2=0F 3=A5 4=D4 5=E8 T=03 I=03")
+            b.Hold(6, "1=FF 2=0F 3=A5 4=D4 5=E8 T=03 I=02")
             Run(Sub()
                     Dim f As Form1 = ShowDevice(b)
                     Assert.Equal(999999999999D, f.nudCount.Value)
                     Assert.Equal("Hours", f.cmbIncrementType.Text)
                     Assert.True(f.chkThousandsSeperator.Checked)
-                    Assert.True(f.radCountUp.Checked)
+                    Assert.True(f.radCountDown.Checked)
                     f.chkSetTime.Checked = False
                     f.nudHours.Value = 5
                     f.cmbIncrementType.SelectedIndex = f.cmbIncrementType.FindString("Days")
                     f.chkThousandsSeperator.Checked = False
                     Save(f, f.btnModuleSave)
                 End Sub)
-            Assert.Equal({"04", "01", "05"}, {b.Value(6, "T"), b.Value(6, "I"), b.Value(6, "H")})
+            Assert.Equal({"04", "00", "05"}, {b.Value(6, "T"), b.Value(6, "I"), b.Value(6, "H")})
         End Using
     End Sub
 

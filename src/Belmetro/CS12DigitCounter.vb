@@ -92,6 +92,8 @@ Namespace Belmetro
                     Case Else
                         Throw New Exception("Invalid thousands seperator setting, case not handled.")
                 End Select
+                ' Character 7 is the bit with value 1, the count direction that WriteConfig sets.
+                Me.CountDirection = If(BinaryString.Substring(7, 1) = "1", Slave.CountDirectionOption.Up, Slave.CountDirectionOption.Down)
             Else
                 Throw New Exception("Error reading thousands seperator setting from device.")
             End If
