@@ -63,7 +63,7 @@ Partial Public Class Form1
         Try
             FilePath = Application.CommonAppDataPath & "\CSCONTROLLER.BIN"
             Dim fs = New FileStream(FilePath, FileMode.OpenOrCreate)
-            Dim formatter = New BinaryFormatter
+            Dim formatter = New BinaryFormatter With {.Binder = New SavedControllersBinder}
             Try
                 myControllers = formatter.Deserialize(fs)
             Catch ex As Exception
@@ -83,6 +83,22 @@ Partial Public Class Form1
         ConfigDigitDropdown(cmbDig3)
         ConfigDigitDropdown(cmbDig4)
     End Sub
+
+    ''' <summary>
+    ''' Lets the controllers file name only the types that a saved controller list is made of, so
+    ''' that a file placed in the shared folder can't make any other type.
+    ''' </summary>
+    Private Class SavedControllersBinder
+        Inherits System.Runtime.Serialization.SerializationBinder
+
+        Public Overrides Function BindToType(ByVal assemblyName As String, ByVal typeName As String) As Type
+            For Each SavedType As Type In {GetType(Belmetro.ControllerCollection(Of Belmetro.Controller)), GetType(List(Of Belmetro.Controller)),
+                                           GetType(Belmetro.Controller), GetType(Belmetro.NetworkConnection), GetType(Belmetro.SerialConnection), GetType(Guid)}
+                If SavedType.FullName = typeName Then Return SavedType
+            Next
+            Throw New System.Runtime.Serialization.SerializationException("The controllers file holds a type that it may not: " & typeName)
+        End Function
+    End Class
 
     Private Sub QueryDevicesDone(ByVal Controllers As Belmetro.ControllerCollection(Of Belmetro.Controller)) Handles myControllers.QueryDevicesDone
         myControllers = Controllers

@@ -9,32 +9,39 @@ Partial Public Class Form1
 		' A SelSlave of any other type, or Nothing, starts no read and leaves the panel unchanged.
 		Select Case True
 			Case TypeOf SelSlave Is Belmetro.CS12DigitCounter
-				' The handler is attached before BeginReadConfig so the completion is not missed.
-				' The Loading panel stays until ReadConfigDone selects another.
+				' The handler is attached before BeginReadConfig so the completion is not missed,
+				' and removed first so that selecting a device again keeps one. The Loading panel
+				' stays until ReadConfigDone selects another.
+				RemoveHandler CType(SelSlave, Belmetro.CS12DigitCounter).ReadConfigDone, AddressOf ReadConfigDone
 				AddHandler CType(SelSlave, Belmetro.CS12DigitCounter).ReadConfigDone, AddressOf ReadConfigDone
 				SelectSlavePanel("Loading")
 				SelSlave.BeginReadConfig()
 
 			Case TypeOf SelSlave Is Belmetro.HourCounter
+				RemoveHandler CType(SelSlave, Belmetro.HourCounter).ReadConfigDone, AddressOf ReadConfigDone
 				AddHandler CType(SelSlave, Belmetro.HourCounter).ReadConfigDone, AddressOf ReadConfigDone
 				SelectSlavePanel("Loading")
 				SelSlave.BeginReadConfig()
 
 			Case TypeOf SelSlave Is Belmetro.Scoreboard
+				RemoveHandler CType(SelSlave, Belmetro.Scoreboard).ReadConfigDone, AddressOf ReadConfigDone
 				AddHandler CType(SelSlave, Belmetro.Scoreboard).ReadConfigDone, AddressOf ReadConfigDone
 				SelectSlavePanel("Loading")
 				SelSlave.BeginReadConfig()
 
 			Case TypeOf SelSlave Is Belmetro.Stoplight
+				RemoveHandler CType(SelSlave, Belmetro.Stoplight).ReadConfigDone, AddressOf ReadConfigDone
 				AddHandler CType(SelSlave, Belmetro.Stoplight).ReadConfigDone, AddressOf ReadConfigDone
 				SelectSlavePanel("Loading")
 				SelSlave.BeginReadConfig()
 
 			Case TypeOf SelSlave Is Belmetro.PriceDisplay
+				RemoveHandler CType(SelSlave, Belmetro.PriceDisplay).ReadConfigDone, AddressOf ReadConfigDone
 				AddHandler CType(SelSlave, Belmetro.PriceDisplay).ReadConfigDone, AddressOf ReadConfigDone
 				SelectSlavePanel("Loading")
 				SelSlave.BeginReadConfig()
 			Case TypeOf SelSlave Is Belmetro.Calendar
+				RemoveHandler CType(SelSlave, Belmetro.Calendar).ReadConfigDone, AddressOf ReadConfigDone
 				AddHandler CType(SelSlave, Belmetro.Calendar).ReadConfigDone, AddressOf ReadConfigDone
 				SelectSlavePanel("Loading")
 				SelSlave.BeginReadConfig()
@@ -156,6 +163,10 @@ Partial Public Class Form1
 								chkTens.Visible = True
 								chkHundreds.Visible = True
 								chkThousands.Visible = True
+								chkOnes.Enabled = True
+								chkTens.Enabled = True
+								chkHundreds.Enabled = True
+								chkThousands.Enabled = True
 								lblDecimalLocation.Visible = True
 								'If it's a scoreboard and the built in capability has been implied the next bit should be executed
 								Dim strLocation As String = Convert.ToString(CType(SelSlave, Belmetro.Scoreboard).DecimalLocation, 2).PadLeft(4, CChar("0"))
@@ -208,9 +219,11 @@ Partial Public Class Form1
 						' Minimum/Maximum throws, and nothing here catches it.
 						tbBlinkRate.Value = .BlinkRate
 						lblBlinkRate.Text = CStr(tbBlinkRate.Value)
-						' A change in state raises chkBlink_CheckedChanged, which starts a device
-						' write.
+						' The box shows the state the light already has, so chkBlink_CheckedChanged,
+						' whose write would end on the None panel, is kept out of this change.
+						RemoveHandler chkBlink.CheckedChanged, AddressOf chkBlink_CheckedChanged
 						chkBlink.Checked = .BlinkState
+						AddHandler chkBlink.CheckedChanged, AddressOf chkBlink_CheckedChanged
 						If chkBlink.Checked = True Then
 							tbBlinkRate.Enabled = True
 						Else
@@ -356,7 +369,7 @@ Partial Public Class Form1
 					.StartHour = CInt(nudStart.Value)
 					.StopHour = CInt(nudStop.Value)
 					.ThousandsSeperator = chkThousandsSeperator.Checked
-					Dim sOption As String = cmbIncrementType.SelectedItem.ToString
+					Dim sOption As String = cmbIncrementType.Text
 					If sOption = "Off" Then
 						.IncrementType = Belmetro.IncrementType.Off
 					ElseIf sOption = "Seconds" Then
@@ -400,7 +413,8 @@ Partial Public Class Form1
 						.DaysToCount = cmbDaysToCount.SelectedIndex + 1
 					End If
 					' The handler is attached before the write starts so the completion reaches
-					' WriteConfigDone.
+					' WriteConfigDone, and removed first so that saving again keeps one.
+					RemoveHandler CType(SelSlave, CS12DigitCounter).WriteConfigDone, AddressOf WriteConfigDone
 					AddHandler CType(SelSlave, CS12DigitCounter).WriteConfigDone, AddressOf WriteConfigDone
 					SelectSlavePanel("Loading")
 					.BeginWriteConfig()
@@ -443,6 +457,7 @@ Partial Public Class Form1
 						.DaysToCount = cmbDaysToCount.SelectedIndex + 1
 
 					End If
+					RemoveHandler CType(SelSlave, HourCounter).WriteConfigDone, AddressOf WriteConfigDone
 					AddHandler CType(SelSlave, HourCounter).WriteConfigDone, AddressOf WriteConfigDone
 					SelectSlavePanel("Loading")
 					.BeginWriteConfig()
@@ -510,6 +525,7 @@ Partial Public Class Form1
 						.CurrentDay = cmbCurrentDay.SelectedIndex + 1
 						.DaysToCount = cmbDaysToCount.SelectedIndex + 1
 					End If
+					RemoveHandler CType(SelSlave, Scoreboard).WriteConfigDone, AddressOf WriteConfigDone
 					AddHandler CType(SelSlave, Scoreboard).WriteConfigDone, AddressOf WriteConfigDone
 					SelectSlavePanel("Loading")
 					.BeginWriteConfig()
@@ -592,6 +608,7 @@ Partial Public Class Form1
 			With CType(SelSlave, Stoplight)
 				.BlinkState = True
 				.BlinkRate = tbBlinkRate.Value
+				RemoveHandler CType(SelSlave, Stoplight).WriteConfigDone, AddressOf WriteConfigDone
 				AddHandler CType(SelSlave, Stoplight).WriteConfigDone, AddressOf WriteConfigDone
 				.BeginWriteConfig()
 			End With

@@ -9,7 +9,8 @@ Partial Public Class Form1
                 SelSlave.Name = txtPriceDisplayName.Text
                 tvControllers.SelectedNode.Text = SelSlave.DisplayName
                 ' The handler is attached before the write begins so that the completion event is
-                ' caught.
+                ' caught, and removed first so that saving again keeps one.
+                RemoveHandler CType(SelSlave, Belmetro.PriceDisplay).WriteConfigDone, AddressOf WriteConfigDone
                 AddHandler CType(SelSlave, Belmetro.PriceDisplay).WriteConfigDone, AddressOf WriteConfigDone
                 SelSlave.BeginWriteConfig()
             End If
@@ -165,6 +166,7 @@ Partial Public Class Form1
 
             ' The handler is attached before BeginWriteConfig so that a fast completion is not
             ' missed.
+            RemoveHandler CType(SelSlave, Belmetro.Calendar).WriteConfigDone, AddressOf WriteConfigDone
             AddHandler CType(SelSlave, Belmetro.Calendar).WriteConfigDone, AddressOf WriteConfigDone
             SelectSlavePanel("Loading")
 
@@ -248,9 +250,10 @@ Partial Public Class Form1
     End Sub
 
     Private Sub Form1_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
-        ' Size and location are saved for the next start.
-        My.Settings.MainFormSize = Me.Size
-        My.Settings.MainFormLocation = Me.Location
+        ' Size and location are saved for the next start; those of the normal window when it is
+        ' minimized or maximized.
+        My.Settings.MainFormSize = If(Me.WindowState = FormWindowState.Normal, Me.Size, Me.RestoreBounds.Size)
+        My.Settings.MainFormLocation = If(Me.WindowState = FormWindowState.Normal, Me.Location, Me.RestoreBounds.Location)
         My.Settings.Save()
     End Sub
 End Class

@@ -885,7 +885,7 @@ Partial Class Form1
         'nudMinutes
         '
         Me.nudMinutes.Location = New System.Drawing.Point(219, 88)
-        Me.nudMinutes.Maximum = New Decimal(New Integer() {60, 0, 0, 0})
+        Me.nudMinutes.Maximum = New Decimal(New Integer() {59, 0, 0, 0})
         Me.nudMinutes.Name = "nudMinutes"
         Me.nudMinutes.Size = New System.Drawing.Size(54, 20)
         Me.nudMinutes.TabIndex = 32

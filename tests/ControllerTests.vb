@@ -18,6 +18,11 @@ Public Class ControllerTests
             Assert.True(r.IsError)
             Assert.Equal("INVALID VARIABLE CODE", r.Message)
             Assert.True(b.Controller.Connection.IsConnected)
+            ' A reply without the codes line, or with a short one, is no answer, and an error.
+            For Each Reply As String In {"NO LINE BREAKS", "get:01:Q" & vbCrLf & "OK", "get:01:Q" & vbCrLf & "OK" & vbCrLf & "E:06 R:00"}
+                r = b.Controller.Connection.ParseCommandResult(Reply)
+                Assert.Equal({"NOT A VALID RESPONSE", "False", "True"}, {r.Message, r.IsConnected.ToString, r.IsError.ToString})
+            Next
         End Using
     End Sub
 
@@ -29,6 +34,15 @@ Public Class ControllerTests
                          b.Controller.Slaves.Select(Function(s) s.GetType))
             Assert.Equal(25, b.Controller.Slaves(5).Address)
             Assert.Equal("Controller", b.Controller.Name)
+            ' Replacing a slave lets the old one go and keeps the others in place; clearing lets all go.
+            Dim Old As Slave = b.Controller.Slaves(0)
+            b.Controller.Slaves(0) = New Scoreboard("", 9)
+            Assert.Equal({9, 2, 3, 4, 5, 25}, b.Controller.Slaves.Select(Function(s) CInt(s.Address)))
+            Assert.Null(Old.Controller)
+            Dim Last As Slave = b.Controller.Slaves(5)
+            b.Controller.Slaves.Clear()
+            Assert.Empty(b.Controller.Slaves)
+            Assert.Null(Last.Controller)
         End Using
     End Sub
 

@@ -134,10 +134,15 @@ Public Class PanelTests
 
     <Fact>
     Public Sub Scoreboard()
-        Using b As New Bus("01:01:Board")
+        Using b As New Bus("01:01:Board", "02:01:Plain")
             b.Hold(1, "1=2C 2=01 D=05 I=01 d=05")
+            b.StandIn.Slaves(2).Values.Remove("d")
             Run(Sub()
-                    Dim f As Form1 = ShowDevice(b)
+                    Dim f As Form1 = OpenForm(b)
+                    ClickNode(f, f.tvControllers.Nodes(0).Nodes(1))
+                    Assert.False(f.chkTens.Enabled)
+                    ClickNode(f, f.tvControllers.Nodes(0).Nodes(0))
+                    Assert.True(f.chkTens.Enabled)
                     Assert.Equal(300D, f.nudCount.Value)
                     Assert.Equal(4, f.cmbDaysToCount.SelectedIndex)
                     Assert.True(f.radCountUp.Checked)
@@ -145,6 +150,21 @@ Public Class PanelTests
                     f.nudCount.Value = 1234
                     f.chkTens.Checked = True
                     Save(f, f.btnModuleSave)
+
+                    ' A read that fails is told once for each click on the device.
+                    b.StandIn.Slaves(1).Values.Remove("D")
+                    Dim Told As Integer
+                    Dim Closer As New Windows.Forms.Timer With {.Interval = 100, .Enabled = True}
+                    AddHandler Closer.Tick, Sub()
+                                                If Application.OpenForms.Count > 1 Then
+                                                    Told += 1
+                                                    Application.OpenForms(Application.OpenForms.Count - 1).Close()
+                                                End If
+                                            End Sub
+                    ClickNode(f, f.tvControllers.Nodes(0).Nodes(0))
+                    ClickNode(f, f.tvControllers.Nodes(0).Nodes(0))
+                    Closer.Stop()
+                    Assert.Equal(2, Told)
                 End Sub)
             Assert.Equal({"D2", "04", "07"}, {b.Value(1, "1"), b.Value(1, "2"), b.Value(1, "d")})
         End Using
@@ -180,20 +200,30 @@ Public Class PanelTests
                     f.cmbIncrementType.SelectedIndex = f.cmbIncrementType.FindString("Days")
                     f.chkThousandsSeperator.Checked = False
                     Save(f, f.btnModuleSave)
+                    Assert.Equal("04", b.Value(6, "T"))
+                    ' A typed increment type that picks no item keeps the one the counter has.
+                    ClickNode(f, f.tvControllers.Nodes(0).Nodes(0))
+                    f.cmbIncrementType.SelectedIndex = -1
+                    f.nudHours.Value = 6
+                    Save(f, f.btnModuleSave)
                 End Sub)
-            Assert.Equal({"04", "00", "05"}, {b.Value(6, "T"), b.Value(6, "I"), b.Value(6, "H")})
+            Assert.Equal({"04", "00", "06"}, {b.Value(6, "T"), b.Value(6, "I"), b.Value(6, "H")})
         End Using
     End Sub
 
     <Fact>
     Public Sub Stoplight()
         Using b As New Bus("03:03:Light")
-            b.Hold(3, "S=02 B=05")
+            b.Hold(3, "S=02 B=05 T=01")
             Run(Sub()
                     Dim f As Form1 = ShowDevice(b)
                     Assert.True(f.radRed.Checked)
                     Assert.Equal(5, f.tbBlinkRate.Value)
-                    Assert.False(f.chkBlink.Checked)
+                    Assert.True(f.chkBlink.Checked)
+                    ' Showing a light that blinks writes nothing, so no write's end hides the panel.
+                    Threading.Thread.Sleep(300)
+                    Application.DoEvents()
+                    Assert.True(f.grpStoplight.Visible)
                     f.radGreen.Checked = True
                     f.txtSLModuleName.Text = "Lamp"
                     f.btnSetStopLight.PerformClick()
@@ -215,7 +245,8 @@ Public Class PanelTests
                     f.radDecDig3.Checked = True
                     f.cmbDig2.SelectedIndex = 9
                     f.txtPriceDisplayName.Text = "Menu"
-                    Save(f, f.btnSavePrice)
+                    f.btnSavePrice.PerformClick()
+                    WaitFor(Function() Not f.grpPriceDisplay.Visible)
                 End Sub)
             Assert.Equal({"04", "09", "Menu"}, {b.Value(4, "d"), b.Value(4, "t"), b.StandIn.Slaves(4).Name})
         End Using
@@ -236,6 +267,10 @@ Public Class PanelTests
                     Save(f, f.btnCalSave)
                 End Sub)
             Assert.Equal({"03", "1E"}, {b.Value(5, "l"), b.Value(5, "5")})
+            ' A field that can't be read fails the read, and is not taken as 0.
+            b.StandIn.Slaves(5).Values.Remove("4")
+            Dim ex As Exception = Assert.ThrowsAny(Of Exception)(Sub() CType(b.Controller.Slaves(0), ValtaLin.Belmetro.Calendar).ReadConfig())
+            Assert.Equal("Error reading month from device.", ex.Message)
         End Using
     End Sub
 End Class

@@ -9,9 +9,10 @@ Public Class SerialConnection
     Inherits Connection
     ''' <summary>
     ''' Shared by every SerialConnection, and it refers to an open port only while SendCommand is
-    ''' running.
+    ''' running. SendCommand holds _Lock meanwhile, so one command at a time uses it.
     ''' </summary>
     Shared _SerialPort As SerialPort
+    Private Shared ReadOnly _Lock As New Object
     Public COMPort As String
     Public BaudRate As Integer
     Public DataBits As Integer
@@ -24,6 +25,7 @@ Public Class SerialConnection
         Dim rVal As String = ""
 
         Dim i As Integer
+        SyncLock _Lock
         Try
             ' The port is opened and closed around every command, so each call stands alone on the
             ' bus. It is opened at 9600 baud, no parity and 8 data bits.
@@ -34,11 +36,12 @@ Public Class SerialConnection
             MoreData = True
             'The time out normaly happends after the last > has been sent
             rVal = _SerialPort.ReadExisting
-            ' Each pass takes whatever has arrived. The loop ends once a ">" is in the buffer, or
-            ' after 21 passes with no ">". If nothing arrived at all, "<Timeout>" is handed to the
-            ' parser instead of an empty string.
+            ' Each pass waits 50 ms, then takes whatever has arrived. The loop ends once a ">" is in
+            ' the buffer, or after 21 passes (about a second) with no ">". If nothing arrived at all,
+            ' "<Timeout>" is handed to the parser instead of an empty string.
             While MoreData
                 Try
+                    System.Threading.Thread.Sleep(50)
                     Dim c As String = _SerialPort.ReadExisting()
                     rVal &= c
                     i += 1
@@ -56,12 +59,16 @@ Public Class SerialConnection
                 End Try
             End While
 
-            _SerialPort.Close()
             result = ParseCommandResult(rVal)
         Catch ex As Exception
             result.Message = ex.Message
             result.IsConnected = False
+            result.IsError = True
+        Finally
+            ' Closed on every path, so a failed write or read leaves the port free for the next open.
+            If _SerialPort IsNot Nothing Then _SerialPort.Close()
         End Try
+        End SyncLock
         Return result
     End Function
 
@@ -115,8 +122,11 @@ Public Class SlaveCollection
     End Sub
 
     Protected Overrides Sub SetItem(ByVal index As Integer, ByVal item As Slave)
-        Me.Items(index).Controller = Nothing
+        ' The old item is let go once it is out of the list, since its Controller setter would
+        ' otherwise remove it first and shift the index.
+        Dim OldItem As Slave = Me.Items(index)
         MyBase.SetItem(index, item)
+        OldItem.Controller = Nothing
         item.Controller = Me.Controller
     End Sub
 
@@ -135,12 +145,15 @@ Public Class SlaveCollection
     End Function
 
     Protected Overrides Sub RemoveItem(ByVal index As Integer)
+        Dim s As Slave = Me.Items(index)
         MyBase.RemoveItem(index)
+        s.Controller = Nothing
     End Sub
 
     Protected Overrides Sub ClearItems()
         Dim s As Slave
-        For Each s In Me.Items
+        ' A copy, because each Controller setter removes its slave from this list.
+        For Each s In Me.Items.ToArray()
             s.Controller = Nothing
         Next
         MyBase.ClearItems()

@@ -134,7 +134,7 @@ Public Class Calendar
     Private Sub ReadConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
 
         Dim r As New AsyncResult
-        ' Reply errors inside ReadConfig do not throw, so IsError here reflects only exceptions.
+        ' A failed read throws inside ReadConfig, so IsError here reports it.
         r.IsError = Not e.Error Is Nothing
         r.Err = e.Error
         RaiseEvent ReadConfigDone(r)
@@ -142,8 +142,8 @@ Public Class Calendar
     End Sub
 
     ''' <summary>
-    ''' Reads each field with a get command. A field whose command fails is set to 0 rather than
-    ''' keeping its previous value, and no error is raised.
+    ''' Reads each field with a get command, and throws at the first whose command fails, so that
+    ''' no field is left at 0 for WriteConfig to send back.
     ''' </summary>
     Public Sub ReadConfig()
         Dim r As ValtaLin.Belmetro.CommandResult
@@ -164,11 +164,12 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":S")
         If Not r.IsError Then
             evenseconds = r.Data
-
+        Else
+            Throw New System.Exception("Error reading seconds from device.")
         End If
 
         ' Data holds two hex digits, and prefixing "&H" makes the string-to-Integer conversion
-        ' read them as hex, so "2C" becomes 44. The fallback 0 gives "&H0", which is 0.
+        ' read them as hex, so "2C" becomes 44.
         Seconds = "&H" & (evenseconds)
 
         evenhours = 0
@@ -176,7 +177,8 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":H")
         If Not r.IsError Then
             evenhours = r.Data
-
+        Else
+            Throw New System.Exception("Error reading hours from device.")
         End If
 
         Hours = "&H" & (evenhours)
@@ -186,7 +188,8 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":M")
         If Not r.IsError Then
             evenminutes = r.Data
-
+        Else
+            Throw New System.Exception("Error reading minutes from device.")
         End If
 
         Minutes = "&H" & (evenminutes)
@@ -196,7 +199,8 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":3")
         If Not r.IsError Then
             evenday = r.Data
-
+        Else
+            Throw New System.Exception("Error reading day from device.")
         End If
 
         Day = "&H" & (evenday)
@@ -206,7 +210,8 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":4")
         If Not r.IsError Then
             evenmonth = r.Data
-
+        Else
+            Throw New System.Exception("Error reading month from device.")
         End If
 
         Month = "&H" & (evenmonth)
@@ -216,7 +221,8 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":5")
         If Not r.IsError Then
             evenyear = r.Data
-
+        Else
+            Throw New System.Exception("Error reading year from device.")
         End If
 
         Year = "&H" & (evenyear)
@@ -227,7 +233,8 @@ Public Class Calendar
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":l")
         If Not r.IsError Then
             eventype = r.Data
-
+        Else
+            Throw New System.Exception("Error reading type from device.")
         End If
 
         Type = "&H" & (eventype)

@@ -42,11 +42,11 @@ Public MustInherit Class Connection
         End If
         result = Split(Message, vbCrLf)
 
-        If result.GetUpperBound(0) > 0 Then
+        If result.GetUpperBound(0) > 1 AndAlso result(2).Length >= 14 Then
 
             ' The second line is the message. The third line holds fixed-position fields: error
             ' code at characters 2-3, result code at 7-8 and data at 12-13, so it must be at least
-            ' 14 characters long.
+            ' 14 characters long. Any other reply is not a valid response, and an error.
             resultReturn.Message = result(1)
             resultReturn.ErrorCode = result(2).Substring(2, 2)
             resultReturn.ResultCode = result(2).Substring(7, 2)
@@ -67,6 +67,7 @@ Public MustInherit Class Connection
 
             resultReturn.Message = "NOT A VALID RESPONSE"
             resultReturn.IsConnected = False
+            resultReturn.IsError = True
 
         End If
 

@@ -82,10 +82,10 @@ Namespace Belmetro
             Dim writer As New StringWriter(New System.Text.StringBuilder)
             Dim ReturnValue As String = ""
             Try
-                Dim stream As New FileStream(FilePath, FileMode.OpenOrCreate)
-                Dim binary As New BinaryFormatter
-                binary.Serialize(stream, Me)
-                stream.Close()
+                Using stream As New FileStream(FilePath, FileMode.Create)
+                    Dim binary As New BinaryFormatter
+                    binary.Serialize(stream, Me)
+                End Using
             Catch ex As Exception
                 Throw ex
             End Try

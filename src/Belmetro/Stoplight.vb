@@ -98,6 +98,7 @@ Public Class Stoplight
 
 
         ' Blink State
+        value = 0
         res = Controller.Connection.SendCommand("get:" & Address.ToString("X2") & ":T", True)
         _IsAttached = res.IsConnected
         If Not res.IsError Then
