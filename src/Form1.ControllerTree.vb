@@ -111,29 +111,29 @@ Partial Public Class Form1
     End Sub
 
     Public Sub PopulateTreeView()
-        Dim Node11 As TreeNode
+        Dim controllerNode As TreeNode
 
         tvControllers.Nodes.Clear()
 
         For Each Controller As Belmetro.Controller In myControllers
             If Controller.Connection.IsConnected Then
-                Node11 = tvControllers.Nodes.Add("contr-" & Controller.GUID.ToString, Controller.Name, 2)
-                Node11.SelectedImageIndex = 2
-                Node11.ImageIndex = 2
+                controllerNode = tvControllers.Nodes.Add("contr-" & Controller.GUID.ToString, Controller.Name, 2)
+                controllerNode.SelectedImageIndex = 2
+                controllerNode.ImageIndex = 2
 
                 For Each device As Belmetro.Slave In Controller.Slaves
 
                     Dim itemNode As TreeNode
-                    itemNode = Node11.Nodes.Add("slave" & device.Address, CStr(device.DisplayName), 0)
+                    itemNode = controllerNode.Nodes.Add("slave" & device.Address, CStr(device.DisplayName), 0)
                     itemNode.SelectedImageIndex = 0
                     itemNode.ImageIndex = 0
 
                 Next
 
             Else
-                Node11 = tvControllers.Nodes.Add("contr-" & Controller.GUID.ToString, Controller.Name, 3)
-                Node11.SelectedImageIndex = 3
-                Node11.ImageIndex = 3
+                controllerNode = tvControllers.Nodes.Add("contr-" & Controller.GUID.ToString, Controller.Name, 3)
+                controllerNode.SelectedImageIndex = 3
+                controllerNode.ImageIndex = 3
             End If
         Next
     End Sub

@@ -1,7 +1,7 @@
 Partial Public Class Form1
     Inherits System.Windows.Forms.Form
 
-#Region "Data Entry Panel 1"
+#Region "Price Display"
     Private Sub btnSavePrice_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnSavePrice.Click
         'validate button only called on Price Display device
 
@@ -101,7 +101,7 @@ Partial Public Class Form1
     End Sub
 #End Region
 
-#Region "Calendar Show"
+#Region "Calendar"
     Private Sub chkCalSetAuto_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkCalSetAuto.CheckedChanged
         ' In auto mode the PC clock supplies every value, so the manual fields are locked.
         If chkCalSetAuto.Checked Then

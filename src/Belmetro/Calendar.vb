@@ -147,97 +147,97 @@ Public Class Calendar
     ''' </summary>
     Public Sub ReadConfig()
         Dim r As ValtaLin.Belmetro.CommandResult
-        Dim evenday, evenhours, evenminutes, evenmonth, evenseconds, eventype, evenyear As Object
+        Dim dayValue, hoursValue, minutesValue, monthValue, secondsValue, typeValue, yearValue As Object
 
 
         ReadName()
 
-        evenseconds = 0
-        evenminutes = 0
-        evenhours = 0
-        evenday = 0
-        evenmonth = 0
-        eventype = 0
-        evenyear = 0
+        secondsValue = 0
+        minutesValue = 0
+        hoursValue = 0
+        dayValue = 0
+        monthValue = 0
+        typeValue = 0
+        yearValue = 0
 
 
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":S")
         If Not r.IsError Then
-            evenseconds = r.Data
+            secondsValue = r.Data
         Else
             Throw New System.Exception("Error reading seconds from device.")
         End If
 
         ' Data holds two hex digits, and prefixing "&H" makes the string-to-Integer conversion
         ' read them as hex, so "2C" becomes 44.
-        Seconds = "&H" & (evenseconds)
+        Seconds = "&H" & (secondsValue)
 
-        evenhours = 0
+        hoursValue = 0
 
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":H")
         If Not r.IsError Then
-            evenhours = r.Data
+            hoursValue = r.Data
         Else
             Throw New System.Exception("Error reading hours from device.")
         End If
 
-        Hours = "&H" & (evenhours)
+        Hours = "&H" & (hoursValue)
 
-        evenminutes = 0
+        minutesValue = 0
 
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":M")
         If Not r.IsError Then
-            evenminutes = r.Data
+            minutesValue = r.Data
         Else
             Throw New System.Exception("Error reading minutes from device.")
         End If
 
-        Minutes = "&H" & (evenminutes)
+        Minutes = "&H" & (minutesValue)
 
-        evenday = 0
+        dayValue = 0
 
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":3")
         If Not r.IsError Then
-            evenday = r.Data
+            dayValue = r.Data
         Else
             Throw New System.Exception("Error reading day from device.")
         End If
 
-        Day = "&H" & (evenday)
+        Day = "&H" & (dayValue)
 
-        evenmonth = 0
+        monthValue = 0
 
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":4")
         If Not r.IsError Then
-            evenmonth = r.Data
+            monthValue = r.Data
         Else
             Throw New System.Exception("Error reading month from device.")
         End If
 
-        Month = "&H" & (evenmonth)
+        Month = "&H" & (monthValue)
 
-        evenyear = 0
+        yearValue = 0
 
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":5")
         If Not r.IsError Then
-            evenyear = r.Data
+            yearValue = r.Data
         Else
             Throw New System.Exception("Error reading year from device.")
         End If
 
-        Year = "&H" & (evenyear)
+        Year = "&H" & (yearValue)
 
-        eventype = 0
+        typeValue = 0
 
         ' The variable code here is a lowercase L, not the digit 1.
         r = Controller.Connection.SendCommand("get:" & Me.Address.ToString("X2") & ":l")
         If Not r.IsError Then
-            eventype = r.Data
+            typeValue = r.Data
         Else
             Throw New System.Exception("Error reading type from device.")
         End If
 
-        Type = "&H" & (eventype)
+        Type = "&H" & (typeValue)
 
 
     End Sub

@@ -49,19 +49,19 @@ Public Class Controller
     ' Events
     Public Delegate Sub QueryDevicesDoneDelegate(ByVal Controller As Controller)
 
-    <NonSerialized()> Public m_delSelectionChanged As QueryDevicesDoneDelegate
+    <NonSerialized()> Public m_delQueryDevicesDone As QueryDevicesDoneDelegate
 
     Public Custom Event QueryDevicesDone As QueryDevicesDoneDelegate
         AddHandler(ByVal value As QueryDevicesDoneDelegate)
-            m_delSelectionChanged = CType(System.Delegate.Combine(m_delSelectionChanged, value), QueryDevicesDoneDelegate)
+            m_delQueryDevicesDone = CType(System.Delegate.Combine(m_delQueryDevicesDone, value), QueryDevicesDoneDelegate)
         End AddHandler
         RemoveHandler(ByVal value As QueryDevicesDoneDelegate)
-            m_delSelectionChanged = CType(System.Delegate.Remove(m_delSelectionChanged, value), QueryDevicesDoneDelegate)
+            m_delQueryDevicesDone = CType(System.Delegate.Remove(m_delQueryDevicesDone, value), QueryDevicesDoneDelegate)
         End RemoveHandler
         RaiseEvent(ByVal Controller As Controller)
             ' Always passes this controller, whatever argument RaiseEvent was given.
-            If m_delSelectionChanged IsNot Nothing Then
-                m_delSelectionChanged.Invoke(Me)
+            If m_delQueryDevicesDone IsNot Nothing Then
+                m_delQueryDevicesDone.Invoke(Me)
             End If
         End RaiseEvent
     End Event
@@ -120,19 +120,19 @@ Public Class Controller
     Public Sub BeginQueryDevices()
 
         _worker = New System.ComponentModel.BackgroundWorker
-        AddHandler _worker.DoWork, AddressOf ReadConfigWorker
-        AddHandler _worker.RunWorkerCompleted, AddressOf ReadConfigCompleted
+        AddHandler _worker.DoWork, AddressOf QueryDevicesWorker
+        AddHandler _worker.RunWorkerCompleted, AddressOf QueryDevicesCompleted
         _worker.RunWorkerAsync()
 
     End Sub
 
-    Private Sub ReadConfigWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+    Private Sub QueryDevicesWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
 
         QueryDevices()
 
     End Sub
 
-    Private Sub ReadConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+    Private Sub QueryDevicesCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
 
         ' e.Error is not examined, so QueryDevicesDone is raised whether or not the scan threw.
         RaiseEvent QueryDevicesDone(Me)

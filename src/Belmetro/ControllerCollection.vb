@@ -44,16 +44,16 @@ Namespace Belmetro
         ''' </summary>
         Public Sub BeginQueryDevices()
             _worker = New BackgroundWorker
-            AddHandler _worker.DoWork, AddressOf ReadConfigWorker
-            AddHandler _worker.RunWorkerCompleted, AddressOf ReadConfigCompleted
+            AddHandler _worker.DoWork, AddressOf QueryDevicesWorker
+            AddHandler _worker.RunWorkerCompleted, AddressOf QueryDevicesCompleted
             _worker.RunWorkerAsync()
         End Sub
 
-        Private Sub ReadConfigWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        Private Sub QueryDevicesWorker(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
             QueryDevices()
         End Sub
 
-        Private Sub ReadConfigCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
+        Private Sub QueryDevicesCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs)
             RaiseEvent QueryDevicesDone(Me)
         End Sub
 
