@@ -61,7 +61,7 @@ Partial Public Class Form1
         Next
 
         Try
-            FilePath = Application.CommonAppDataPath & "\CSCONTROLLER.BIN"
+            FilePath = Application.CommonAppDataPath & "\" & FileName
             Dim fs = New FileStream(FilePath, FileMode.OpenOrCreate)
             Dim formatter = New BinaryFormatter With {.Binder = New SavedControllersBinder}
             Try

@@ -169,7 +169,7 @@ Partial Public Class Form1
 								chkThousands.Enabled = True
 								lblDecimalLocation.Visible = True
 								'If it's a scoreboard and the built in capability has been implied the next bit should be executed
-								Dim strLocation As String = Convert.ToString(CType(SelSlave, Belmetro.Scoreboard).DecimalLocation, 2).PadLeft(4, CChar("0"))
+								Dim strLocation As String = Convert.ToString(.DecimalLocation, 2).PadLeft(4, "0"c)
 								If strLocation.Substring(0, 1) = "1" Then
 									chkThousands.Checked = True
 								Else

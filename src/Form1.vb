@@ -51,8 +51,7 @@ Partial Class Form1
     Friend WithEvents chkThousandsSeperator As System.Windows.Forms.CheckBox
 
     ''' <summary>
-    ''' A Const is copied into code that references it at compile time, so other assemblies keep the
-    ''' old name until they are rebuilt.
+    ''' The file, in the application's common data folder, that the controllers are saved to.
     ''' </summary>
     Public Const FileName As String = "CSCONTROLLER.BIN"
 

@@ -9,8 +9,7 @@ Public Class frmAddNetwork
         nubRemotePort.Minimum = 1
         nubLocalPort.Maximum = 65535
         nubRemotePort.Maximum = 65535
-        Dim Devices As New Belmetro.ControllerCollection(Of Controller)()
-        Devices = NetworkConnection.DiscoverNetworkDevices()
+        Dim Devices As Belmetro.ControllerCollection(Of Controller) = NetworkConnection.DiscoverNetworkDevices()
         lstDevices.DisplayMember = "DisplayName"
         lstDevices.Items.Clear()
         ' This plain string sits at index 0, so it fails the Controller test and leads to the

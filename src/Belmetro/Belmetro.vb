@@ -249,7 +249,6 @@ Public MustInherit Class Slave
         If Me.IsAttached Then
             'Set the address
             Dim sValue As String = value.ToString("X2")
-            Dim IsError As Boolean = False
             Dim cRes As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":A:" & sValue)
             If cRes.IsError Then
                 Throw New Exception("Error setting device address." & vbCrLf & cRes.Message)
@@ -467,7 +466,6 @@ Public Class PriceDisplay
     Public Sub WriteDigit1()
         ' Written as two hex digits, so 26 becomes "1A". Values over 255 give more digits.
         Dim sRes As String = Digit1.ToString("X2")
-        Dim IsError As Boolean = False
         Dim cRes As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":o:" & sRes)
         _IsAttached = cRes.IsConnected
         If cRes.IsError Then Throw New Exception("Error setting digit 1." & vbCrLf & cRes.Message)
@@ -476,7 +474,6 @@ Public Class PriceDisplay
     <DebuggerNonUserCode()> _
     Public Sub WriteDigit2()
         Dim sRes As String = Digit2.ToString("X2")
-        Dim IsError As Boolean = False
         Dim cRes As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":t:" & sRes)
         _IsAttached = cRes.IsConnected
         If cRes.IsError Then Throw New Exception("Error setting digit 2." & vbCrLf & cRes.Message)
@@ -485,7 +482,6 @@ Public Class PriceDisplay
     <DebuggerNonUserCode()> _
     Public Sub WriteDigit3()
         Dim sRes As String = Digit3.ToString("X2")
-        Dim IsError As Boolean = False
         Dim cRes As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":n:" & sRes)
         _IsAttached = cRes.IsConnected
         If cRes.IsError Then Throw New Exception("Error setting digit 3." & vbCrLf & cRes.Message)
@@ -494,7 +490,6 @@ Public Class PriceDisplay
     <DebuggerNonUserCode()> _
     Public Sub WriteDigit4()
         Dim sRes As String = Digit4.ToString("X2")
-        Dim IsError As Boolean = False
         Dim cRes As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":s:" & sRes)
         _IsAttached = cRes.IsConnected
         If cRes.IsError Then Throw New Exception("Error setting digit 4." & vbCrLf & cRes.Message)
@@ -503,7 +498,6 @@ Public Class PriceDisplay
     <DebuggerNonUserCode()> _
     Public Sub WriteDecimalLocation()
         Dim sRes As String = DecimalLocation.ToString("X2")
-        Dim IsError As Boolean = False
         Dim cRes As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":d:" & sRes)
         _IsAttached = cRes.IsConnected
         If cRes.IsError Then Throw New Exception("Error setting digit decimal location." & vbCrLf & cRes.Message)

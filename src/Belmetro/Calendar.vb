@@ -272,7 +272,6 @@ Public Class Calendar
     ''' </summary>
     Public Overridable Sub WriteConfig()
 
-        Dim doStoplightCommand As Boolean = False
         Dim r As ValtaLin.Belmetro.CommandResult
         Dim commandValue As String
 

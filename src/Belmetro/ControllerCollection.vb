@@ -79,8 +79,6 @@ Namespace Belmetro
         ''' FilePath.
         ''' </summary>
         Public Function ToBinary(ByVal FilePath As String) As String
-            Dim writer As New StringWriter(New System.Text.StringBuilder)
-            Dim ReturnValue As String = ""
             Try
                 Using stream As New FileStream(FilePath, FileMode.Create)
                     Dim binary As New BinaryFormatter
@@ -89,7 +87,7 @@ Namespace Belmetro
             Catch ex As Exception
                 Throw ex
             End Try
-            Return ReturnValue
+            Return ""
         End Function
 
 

@@ -145,7 +145,6 @@ Public Class Stoplight
 
     Public Sub WriteLights()
         Dim Val As String = Lights.ToString("X2")
-        Dim Err As Boolean = False
         Dim res As CommandResult = Controller.Connection.SendCommand("set:" & Address.ToString("X2") & ":S:" & Val, True)
         _IsAttached = res.IsConnected
         If res.IsError Then
