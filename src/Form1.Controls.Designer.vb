@@ -68,7 +68,7 @@ Partial Class Form1
     Friend WithEvents radDecDig4 As System.Windows.Forms.RadioButton
     Friend WithEvents radNoDecimal As System.Windows.Forms.RadioButton
     Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
-    Friend WithEvents NewNetworkControllerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AddControllerToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents NetworkAttachedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents SerialPortAttachedToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
     Friend WithEvents grpLoading As System.Windows.Forms.GroupBox

@@ -13,7 +13,7 @@ Partial Class Form1
         Me.ToolStripMenuItem1 = New System.Windows.Forms.ToolStripSeparator
         Me.ExitToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.ToolsToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
-        Me.NewNetworkControllerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
+        Me.AddControllerToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.NetworkAttachedToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.SerialPortAttachedToolStripMenuItem = New System.Windows.Forms.ToolStripMenuItem
         Me.StatusStrip1 = New System.Windows.Forms.StatusStrip
@@ -174,17 +174,17 @@ Partial Class Form1
         '
         'ToolsToolStripMenuItem
         '
-        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NewNetworkControllerToolStripMenuItem})
+        Me.ToolsToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.AddControllerToolStripMenuItem})
         Me.ToolsToolStripMenuItem.Name = "ToolsToolStripMenuItem"
         Me.ToolsToolStripMenuItem.Size = New System.Drawing.Size(48, 20)
         Me.ToolsToolStripMenuItem.Text = "&Tools"
         '
-        'NewNetworkControllerToolStripMenuItem
+        'AddControllerToolStripMenuItem
         '
-        Me.NewNetworkControllerToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NetworkAttachedToolStripMenuItem, Me.SerialPortAttachedToolStripMenuItem})
-        Me.NewNetworkControllerToolStripMenuItem.Name = "NewNetworkControllerToolStripMenuItem"
-        Me.NewNetworkControllerToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
-        Me.NewNetworkControllerToolStripMenuItem.Text = "&Add Controller"
+        Me.AddControllerToolStripMenuItem.DropDownItems.AddRange(New System.Windows.Forms.ToolStripItem() {Me.NetworkAttachedToolStripMenuItem, Me.SerialPortAttachedToolStripMenuItem})
+        Me.AddControllerToolStripMenuItem.Name = "AddControllerToolStripMenuItem"
+        Me.AddControllerToolStripMenuItem.Size = New System.Drawing.Size(152, 22)
+        Me.AddControllerToolStripMenuItem.Text = "&Add Controller"
         '
         'NetworkAttachedToolStripMenuItem
         '
